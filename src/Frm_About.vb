@@ -1,0 +1,3 @@
+Public Class Frm_About
+    Inherits Form
+End Class

@@ -1,0 +1,3 @@
+Public Class Frm_Calibrate_DataTime
+    Inherits Form
+End Class

@@ -1,0 +1,3 @@
+Public Class Frm_Calibrate_VoltCurrent
+    Inherits Form
+End Class

@@ -1,0 +1,3 @@
+Public Class Frm_Calibrate_VoltCurrent520
+    Inherits Form
+End Class

@@ -1,0 +1,3 @@
+Public Class Frm_DownLoadPic
+    Inherits Form
+End Class

@@ -1,0 +1,3 @@
+Public Class Frm_Frequency
+    Inherits Form
+End Class

@@ -1,0 +1,3 @@
+Public Class Frm_Func_Set
+    Inherits Form
+End Class

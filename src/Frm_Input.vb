@@ -1,0 +1,3 @@
+Public Class Frm_Input
+    Inherits Form
+End Class

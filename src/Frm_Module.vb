@@ -1,0 +1,3 @@
+Public Class Frm_Module
+    Inherits Form
+End Class

@@ -1,0 +1,3 @@
+Public Class Frm_Module520
+    Inherits Form
+End Class

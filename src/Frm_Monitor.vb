@@ -1,0 +1,3 @@
+Public Class Frm_Monitor
+    Inherits Form
+End Class

@@ -1,0 +1,3 @@
+Public Class Frm_Monitor520
+    Inherits Form
+End Class

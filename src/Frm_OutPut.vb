@@ -1,0 +1,3 @@
+Public Class Frm_OutPut
+    Inherits Form
+End Class

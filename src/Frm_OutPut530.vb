@@ -1,0 +1,3 @@
+Public Class Frm_OutPut530
+    Inherits Form
+End Class

@@ -1,0 +1,3 @@
+Public Class Frm_System
+    Inherits Form
+End Class

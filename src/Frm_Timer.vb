@@ -1,0 +1,3 @@
+Public Class Frm_Timer
+    Inherits Form
+End Class

@@ -1,0 +1,3 @@
+Public Class Frm_Timer_Machine
+    Inherits Form
+End Class

@@ -1,0 +1,3 @@
+Public Class Frm_Timers520
+    Inherits Form
+End Class

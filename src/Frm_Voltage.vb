@@ -1,0 +1,3 @@
+Public Class Frm_Voltage
+    Inherits Form
+End Class

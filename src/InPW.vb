@@ -1,0 +1,3 @@
+Public Class InPW
+    Inherits Form
+End Class

@@ -1,0 +1,3 @@
+Public Class OperateSet
+    Inherits Form
+End Class

@@ -1,0 +1,33 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Public Class MainWindowTests
+    <Fact>
+    Public Sub StartBuildsTreeForSavedModelAndLanguage()
+        UI.Run(Sub()
+                   Dim window = UI.Main()
+                   Assert.StartsWith("HAT560", window.Text)
+                   Assert.Equal({"模块配置", "模块监控", "模块校准"}, window.TreeView1.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+                   Assert.Equal(8, window.TreeView1.Nodes(0).Nodes.Count)
+                   Assert.Equal("远程监控", window.TreeView1.Nodes(1).Nodes(0).Text)
+                   Assert.Equal("文件(&F)", window.FileMenu.Text)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PrintWritesNamesAndValuesOfLoadedModel()
+        UI.Run(Sub()
+                   Dim window = UI.Main()
+                   Dim previewed As Boolean
+                   UI.OnDialog = Sub(d)
+                                     previewed = TypeOf d Is PrintPreviewDialog
+                                     d.Close()
+                                 End Sub
+                   window.打印PToolStripMenuItem.PerformClick()
+                   Assert.True(previewed)
+                   Dim lines = IO.File.ReadAllLines(IO.Path.Combine(Application.StartupPath, "PrintConfigTemp.hgm"))
+                   Assert.Contains("一路电压正常延时时间(秒)=10", lines)
+                   Assert.Contains("口令设置=318", lines)
+                   Assert.Contains("系统类型设置=1#市电 2#发电", lines)
+               End Sub)
+    End Sub
+End Class
