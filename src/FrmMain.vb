@@ -142,7 +142,6 @@ Public Class FrmMain
         Me.Label1.Text = TextStr
         fr.Text = TextStr
         fr.AutoScroll = True
-        fr.AutoSize = True
         fr.AutoSizeMode = Windows.Forms.AutoSizeMode.GrowAndShrink
         fr.MdiParent = Me
         fr.ControlBox = False

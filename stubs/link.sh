@@ -2,10 +2,12 @@
 # Stand-in for the serial line and the controller (not the real thing): a socat pty pair, one end
 # linked as /dev/ttyUSB0 for the program, the controller stand-in on the other end.
 #   bash stubs/link.sh start [HAT560|HAT520|HAT530] [ADDR]    bash stubs/link.sh stop
+# HAT500_PORT and HAT500_LOG move the link and the log (for runs side by side).
 # The program must run with LD_PRELOAD=<stubs>/ptyshim.so (printed by start) to open the pty.
 set -e
 dir=$(cd "$(dirname "$0")" && pwd)
-port=/dev/ttyUSB0 ctl=/tmp/hat500-ctl pids=/tmp/hat500-link.pids log=/tmp/hat500-controller.log
+port=${HAT500_PORT:-/dev/ttyUSB0} log=${HAT500_LOG:-/tmp/hat500-controller.log}
+ctl=/tmp/hat500-ctl-${port##*/} pids=/tmp/hat500-link-${port##*/}.pids
 exe=$dir/Controller/bin/Release/net48/Controller.exe
 
 stop() {
