@@ -368,7 +368,12 @@ Public Class FrmMain
     ''' or Data Adjust (HAT520/HAT530). That order must be kept.
     ''' </summary>
     Public Sub TreeLanguage()
+        ' Mono selects another node while Clear removes the selected one; LFlag keeps that
+        ' selection from opening a form.
+        Dim Flag As Boolean = LFlag
+        LFlag = False
         TreeView1.Nodes.Clear()
+        LFlag = Flag
         TreeView1.BeginUpdate()
         If (InitValue(0) = "HAT560") Then
             If (InitValue(1) = 0) Then

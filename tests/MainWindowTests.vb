@@ -14,7 +14,7 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
-    Public Sub PrintWritesNamesAndValuesOfLoadedModel()
+    Public Sub NewThenPrintWritesNamesAndValuesOfLoadedModel()
         UI.Run(Sub()
                    Dim window = UI.Main()
                    Dim previewed As Boolean
@@ -22,6 +22,9 @@ Public Class MainWindowTests
                                      previewed = TypeOf d Is PrintPreviewDialog
                                      d.Close()
                                  End Sub
+                   window.HAT560ToolStripMenuItem.PerformClick()
+                   Assert.Equal(3, window.TreeView1.Nodes.Count)
+                   Assert.Equal("模块设置", window.Label1.Text)
                    window.打印PToolStripMenuItem.PerformClick()
                    Assert.True(previewed)
                    Dim lines = IO.File.ReadAllLines(IO.Path.Combine(Application.StartupPath, "PrintConfigTemp.hgm"))
