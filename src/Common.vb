@@ -586,7 +586,7 @@ ErrExit:
         EventLog(Num, 0) = "20" & Hex(InData(0) >> 8).PadLeft(2, "0") & "/" & Hex(InData(0) Mod 256).PadLeft(2, "0") & "/" & Hex(InData(1) >> 8).PadLeft(2, "0") & vbCrLf _
         & Hex(InData(1) Mod 256).PadLeft(2, "0") & ":" & Hex(InData(2) >> 8).PadLeft(2, "0") & ":" & Hex(InData(2) Mod 256).PadLeft(2, "0")
         EventLog(Num, 1) = "UA1=" & InData(3) & vbCrLf & "UB1=" & InData(4) & vbCrLf & "UC1=" & InData(5)
-        EventLog(Num, 2) = "UA1=" & InData(6) & vbCrLf & "UB1=" & InData(7) & vbCrLf & "UC1=" & InData(8)
+        EventLog(Num, 2) = "UA2=" & InData(6) & vbCrLf & "UB2=" & InData(7) & vbCrLf & "UC2=" & InData(8)
         EventLog(Num, 3) = Format(InData(12) / 10, "0.0")
         EventLog(Num, 4) = Format(InData(13) / 10, "0.0")
         EventLog(Num, 5) = Event_Type(InData(16))
