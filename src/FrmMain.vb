@@ -368,6 +368,9 @@ Public Class FrmMain
     ''' or Data Adjust (HAT520/HAT530). That order must be kept.
     ''' </summary>
     Public Sub TreeLanguage()
+        ' Under Mono, clearing the tree while a root node is selected selects another node and
+        ' raises AfterSelect on a half-cleared tree; nothing selected, Clear raises nothing.
+        TreeView1.SelectedNode = Nothing
         TreeView1.Nodes.Clear()
         TreeView1.BeginUpdate()
         If (InitValue(0) = "HAT560") Then
@@ -726,6 +729,10 @@ Public Class FrmMain
             ComCmd.WConfig = True
         End If
 
+    End Sub
+
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        If MsgBox(Info(ParaSet.info_Text.确定要取消), MsgBoxStyle.OkCancel + MsgBoxStyle.Question, Info(ParaSet.info_Text.提示)) = MsgBoxResult.Ok Then CancelFlag = 0
     End Sub
 
     Private Sub 打印PToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 打印PToolStripMenuItem.Click
