@@ -55,10 +55,7 @@ Public Class AdjustPage
 
     ''' <summary>From the first row to the last: the new values (All) or the changed ones, 65535 for the rest.</summary>
     Protected Overridable Function Buffer() As UInt16()
-        Dim b(Idx.Last - Idx(0)) As UInt16
-        For k = 0 To b.Length - 1
-            b(k) = 65535
-        Next
+        Dim b = Enumerable.Repeat(65535US, Idx.Last - Idx(0) + 1).ToArray()
         For k = 0 To Idx.Count - 1
             If NewV(k).Enabled And (All Or NewV(k).Value <> Cur(k).Tag) Then b(Idx(k) - Idx(0)) = NewV(k).Value
         Next

@@ -22,7 +22,7 @@ Public Class AdjustTests
     End Sub
 
     Private Function Writes() As String()
-        Return Link.Log().Where(Function(l) l.Contains(" 06 write")).Select(Function(l) l.Substring(13)).ToArray()
+        Return Link.Log().Where(Function(l) l.Contains(" 06 write")).Select(Function(l) l.Substring(l.IndexOf("reg ") + 4)).ToArray()
     End Function
 
     Private Sub CtrlJZ(ByVal w As FrmMain)
@@ -41,8 +41,7 @@ Public Class AdjustTests
                                p.Picker.Value = #2/29/2024 1:45:10 PM#
                                p.BtnWrite.PerformClick()
                                Read()
-                               Assert.Equal({"06 write reg 128 = 36", "06 write reg 129 = 2", "06 write reg 130 = 41", "06 write reg 131 = 19",
-                                             "06 write reg 132 = 69", "06 write reg 133 = 16", "06 write reg 134 = 4"}, Writes())
+                               Assert.Equal({"128 = 36", "129 = 2", "130 = 41", "131 = 19", "132 = 69", "133 = 16", "134 = 4"}, Writes())
                                Assert.Matches("^2024-02-29 13:45:1\d 星期四$", p.Clk.Text)
                            End Sub)
     End Sub
@@ -59,7 +58,7 @@ Public Class AdjustTests
                                p.BtnWrite.PerformClick()
                                Read()
                                Assert.Equal(10, Writes().Length)
-                               Assert.DoesNotContain(Writes(), Function(l) l.Contains("reg 144 "))
+                               Assert.DoesNotContain(Writes(), Function(l) l.StartsWith("144 "))
                                Assert.Equal({"10", "45"}, {p.Cur(3).Text, p.Cur(8).Text})
                            End Sub)
     End Sub
@@ -76,7 +75,7 @@ Public Class AdjustTests
                                p.BtnWrite.PerformClick()
                                Assert.Equal(1UI << 16 Or 51UI, ComCmd.WriteJZData)
                                Read()
-                               Assert.Equal({"06 write reg 52 = 1021"}, Writes())
+                               Assert.Equal({"52 = 1021"}, Writes())
                                Assert.Equal("1021", p.Cur(1).Text)
                                CtrlJZ(w)
                                Assert.Equal(1, w.TreeView1.Nodes(2).Nodes.Count)
@@ -96,7 +95,7 @@ Public Class AdjustTests
                                    p.NewV(12).Value = 120
                                    p.BtnWrite.PerformClick()
                                    Read()
-                                   Assert.Equal({"06 write reg 2012 = 120"}, Writes())
+                                   Assert.Equal({"2012 = 120"}, Writes())
                                    CtrlJZ(w)
                                    Assert.Equal(2, w.TreeView1.Nodes.Count)
                                Finally
