@@ -5,6 +5,9 @@ Public Class MainWindowTests
     Public Sub StartBuildsTreeForSavedModelAndLanguage()
         UI.Run(Sub()
                    Dim window = UI.Main()
+                   Global.HAT500.My.MySettings.Default.ModName = "HAT560" : Global.HAT500.My.MySettings.Default.Languange = "0"
+                   window.FrmMain_load(window, EventArgs.Empty)
+                   window.TmrMain.Stop()
                    Assert.StartsWith("HAT560", window.Text)
                    Assert.Equal({"模块配置", "模块监控", "模块校准"}, window.TreeView1.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
                    Assert.Equal(8, window.TreeView1.Nodes(0).Nodes.Count)
@@ -17,6 +20,7 @@ Public Class MainWindowTests
     Public Sub NewThenPrintWritesNamesAndValuesOfLoadedModel()
         UI.Run(Sub()
                    Dim window = UI.Main()
+                   InitValue(1) = 0
                    Dim previewed As Boolean
                    UI.OnDialog = Sub(d)
                                      previewed = TypeOf d Is PrintPreviewDialog
