@@ -31,6 +31,7 @@ Public Module UI
                          Texts.Clear()
                          Answer = DialogResult.OK
                          OnDialog = Nothing
+                         If fr.IsDisposed Then fr = New Form     ' a page an earlier test closed is not the open one
                          body()
                      Catch ex As Exception
                          failure = ex
