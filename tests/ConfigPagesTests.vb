@@ -105,9 +105,12 @@ Public Class ConfigPagesTests
     <Fact>
     Public Sub EnglishPageHasEnglishNamesAndTables()
         UI.Run(Sub()
-                   Dim w = NewHAT560()
+                   Dim w = NewHAT560(), f = IO.Path.GetTempFileName() & ".hgm"
+                   Choose(f)
+                   w.另存为ToolStripMenuItem.PerformClick()
                    Try
                        w.英文ToolStripMenuItem.PerformClick()
+                       Assert.True(w.ToolStripTextBox4.Visible)
                        Assert.Equal("Password", fr.Controls(2).Text)
                        Assert.Equal("1# Mains 2# Gens", Box(30).Text)
                    Finally

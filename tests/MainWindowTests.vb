@@ -4,10 +4,11 @@ Public Class MainWindowTests
     <Fact>
     Public Sub StartBuildsTreeForSavedModelAndLanguage()
         UI.Run(Sub()
-                   Dim window = UI.Main()
                    Global.HAT500.My.MySettings.Default.ModName = "HAT560" : Global.HAT500.My.MySettings.Default.Languange = "0"
-                   window.FrmMain_load(window, EventArgs.Empty)
-                   window.TmrMain.Stop()
+                   Global.HAT500.My.MyProject.Forms.FrmMain = Nothing   ' a new window, as at start
+                   ModAddr = 0
+                   Dim window = UI.Main()
+                   Assert.Equal(1, CInt(ModAddr))
                    Assert.StartsWith("HAT560", window.Text)
                    Assert.Equal({"模块配置", "模块监控", "模块校准"}, window.TreeView1.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
                    Assert.Equal(8, window.TreeView1.Nodes(0).Nodes.Count)
