@@ -2,6 +2,7 @@ Public Class MonitorTests
     ''' <summary>The monitoring page as the tree opens it (a new instance each time).</summary>
     Private Function Open() As MonitorPage
         fr.Close()
+        Global.HAT500.My.MyProject.Forms.Frm_Monitor = Nothing : Global.HAT500.My.MyProject.Forms.Frm_Monitor520 = Nothing
         UI.Main().TreeViewEvents("远程监控")
         Return fr
     End Function
