@@ -89,6 +89,8 @@ ErrExit:
                             FrmMain.ToolStripProgressBar1.Value = 90
                         End If
                     End If
+                Else
+                    Return Ret
                 End If
             Else
                 Return Ret
@@ -335,6 +337,7 @@ Readit:
                 If ReadFlag Then Exit Do
                 TryNum -= 1
             Loop Until TryNum <= 0
+            If Not ReadFlag Then GoTo ErrExit
 
             If (DataLeng > iBytesOfOnePacket) And (FunNum <> 1) And (FunNum <> 5) And (FunNum <> 6) Then
                 XP += iBytesOfOnePacket
@@ -824,7 +827,7 @@ ErrExit:
         If exceptionFlag And debugException Then
             Try
 
-                If FileLen(debug_error_file) > 1024 * 512 Then
+                If IO.File.Exists(debug_error_file) AndAlso FileLen(debug_error_file) > 1024 * 512 Then
                     FileCopy(debug_error_file, debug_error_file & Format(Now, "yyyyMMddHHmmss").ToString & ".txt")
                     IO.File.Create(debug_error_file).Dispose()
                 End If

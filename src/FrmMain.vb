@@ -278,11 +278,10 @@ Public Class FrmMain
 
     Private Sub ToolStripTextBox3_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripTextBox3.TextChanged
         ' Val gives 0 for non-numeric text, so anything outside 1..254 becomes address 1; typing
-        ' 300 or "abc" leaves ModAddr = 1. Str puts a leading space before positive numbers
-        ' (Str(5) is " 5"), so this test differs for every valid entry and the text is rewritten
-        ' with the clamped value.
+        ' 300 or "abc" leaves ModAddr = 1. The text is rewritten only when it differs from the
+        ' clamped value, so typing a valid address digit by digit keeps what was typed.
         ModAddr = IIf(((Val(ToolStripTextBox3.Text) > 254) Or (Val(ToolStripTextBox3.Text) < 1)), 1, Val(ToolStripTextBox3.Text))
-        If (ToolStripTextBox3.Text <> Str(ModAddr)) Then
+        If (ToolStripTextBox3.Text <> Trim(Str(ModAddr))) Then
             ToolStripTextBox3.Text = ModAddr
         End If
 
@@ -352,7 +351,7 @@ Public Class FrmMain
 
 
     Private Sub 端口UToolStripMenuItem_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles 端口UToolStripMenuItem.DropDownOpening
-        端口UToolStripMenuItem.DropDownItems.Item(ToolStripSplitButton1.SelectedIndex).Select()
+        If ToolStripSplitButton1.SelectedIndex >= 0 Then 端口UToolStripMenuItem.DropDownItems.Item(ToolStripSplitButton1.SelectedIndex).Select()
     End Sub
 
     Private Sub ToolStripButton7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton7.Click

@@ -394,9 +394,9 @@ Module MainF
                     End If
                     FrmMain.ToolStripProgressBar1.Value = 100
                     FrmMain.ToolStripProgressBar1.Visible = False
+                    MsgBox(Info(ParaSet.info_Text.模块配置写入完成), MsgBoxStyle.Information, Info(ParaSet.info_Text.提示))
                 End If
                 ComCmd.WritePicture = False
-                MsgBox(Info(ParaSet.info_Text.模块配置写入完成), MsgBoxStyle.Information, Info(ParaSet.info_Text.提示))
             Case Else
                 WorkNum = 1
         End Select
@@ -445,6 +445,7 @@ Module MainF
                         ' Controllers below version &H220 get nothing from index 54 onward, which
                         ' is 保留 and the three 电压互感器 entries of HAT560_Config2.
                         If (HAT560Version < &H220 And i >= (HAT560_Config1.总数 + 3)) Then
+                            FrmMain.ToolStripProgressBar1.Value = 70 + i * 30 \ (IndataConfig.GetLongLength(0) - 1)
                             Continue For
                         End If
 

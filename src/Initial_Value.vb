@@ -316,7 +316,7 @@ Module Initial_Value
     End Sub
     ''' <summary>
     ''' HAT520 defaults in the 41-slot layout of Fun_Name_init520. ReDim zeroes every UInt16, so a
-    ''' slot not assigned below, such as PY_System + 6, defaults to 0.
+    ''' slot not assigned below defaults to 0.
     ''' </summary>
     Public Sub IndataConfig_Init520()
         ReDim InitConfig(Config_Count - 1)
@@ -344,7 +344,7 @@ Module Initial_Value
         InitConfig(PY_System + 4) = 115
         InitConfig(PY_System + 5) = 113
 
-        InitConfig(PY_System + 14) = 3
+        InitConfig(PY_System + 6) = 3
 
         InitConfig(PY_System + 7) = 1
 

@@ -22,9 +22,9 @@ Module PrintConfig
         Dim file_name As String
         Dim objWriter As StreamWriter
         file_name = Application.StartupPath + "\PrintConfigTemp.hgm"
-        ' False overwrites any file left from an earlier run.
-        objWriter = My.Computer.FileSystem.OpenTextFileWriter(file_name, False)
         Try
+            ' False overwrites any file left from an earlier run.
+            objWriter = My.Computer.FileSystem.OpenTextFileWriter(file_name, False)
             ' HAT560 uses fixed indices. Every other model uses the PY_ offsets, and some lines
             ' are written only for HAT530.
             If InitValue(0) = "HAT560" Then
@@ -161,7 +161,7 @@ Module PrintConfig
         Finally
             ' This closes the writer even when the Catch returns, so the file is complete before
             ' pd_BeginPrint opens it for reading.
-            objWriter.Close()
+            If objWriter IsNot Nothing Then objWriter.Close()
         End Try
 
         '========打印=========

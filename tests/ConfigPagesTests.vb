@@ -137,6 +137,7 @@ Public Class ConfigPagesTests
                        w.TreeView1.SelectedNode = w.TreeView1.Nodes(0).Nodes(2)
                        Assert.Equal("三相四线", Box(PY_System).Text)
                        Assert.Equal(230D, Box(PY_System + 1).Value)
+                       Assert.Equal(3D, Box(PY_System + 6).Value)
                        w.TreeView1.SelectedNode = w.TreeView1.Nodes(0).Nodes(4)
                        Assert.Equal("20 ATS电源A相", Box(PY_Output).Text)
                    Finally

@@ -64,6 +64,10 @@ Public Class LinkTests
                        Assert.Equal(1, CInt(ModAddr))
                        window.ToolStripTextBox3.Text = "254"
                        Assert.Equal(254, CInt(ModAddr))
+                       window.ToolStripSplitButton1.Items.Clear()                ' as ComCheck leaves them on a machine with no ports
+                       window.端口UToolStripMenuItem.DropDownItems.Clear()
+                       window.端口UToolStripMenuItem.ShowDropDown()
+                       window.端口UToolStripMenuItem.HideDropDown()
                    Finally
                        Link.Stop()
                    End Try
@@ -137,6 +141,33 @@ Public Class LinkTests
                        InitValue(0) = "HAT560"
                        Disconnect(window)
                        window.ModelInit()
+                   End Try
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ReadFailsWhenTheSecondHAT560BlockTimesOut()
+        UI.Run(Sub()
+                   Dim window = UI.Main()
+                   Link.Start("HAT560")
+                   Dim controller = IO.File.ReadAllLines("/tmp/hat500-link-" & IO.Path.GetFileName(Link.Port) & ".pids")(1)
+                   Dim stall As System.Action = Nothing
+                   stall = Sub()
+                               If COM.BytesToRead > 0 Or Not Tmr_Rxd.Enabled Then    ' the first block is in
+                                   Process.Start("kill", "-STOP " & controller).WaitForExit()
+                               Else
+                                   window.BeginInvoke(stall)
+                               End If
+                           End Sub
+                   Try
+                       MonitorContrName = "HAT560"
+                       window.BeginInvoke(stall)
+                       Assert.False(ReadConfig())
+                       Assert.Contains(Info(ParaSet.info_Text.读取数据失败), UI.Texts)
+                       Assert.DoesNotContain(Link.Log(), Function(l) l.Contains("read reg 86"))
+                   Finally
+                       Process.Start("kill", "-CONT " & controller).WaitForExit()
+                       Link.Stop()
                    End Try
                End Sub)
     End Sub

@@ -32,10 +32,20 @@ Public Class MainWindowTests
                    Assert.Equal("模块设置", window.Label1.Text)
                    window.打印PToolStripMenuItem.PerformClick()
                    Assert.True(previewed)
-                   Dim lines = IO.File.ReadAllLines(IO.Path.Combine(Application.StartupPath, "PrintConfigTemp.hgm"))
+                   Dim temp = IO.Path.Combine(Application.StartupPath, "PrintConfigTemp.hgm"), lines = IO.File.ReadAllLines(temp)
                    Assert.Contains("一路电压正常延时时间(秒)=10", lines)
                    Assert.Contains("口令设置=318", lines)
                    Assert.Contains("系统类型设置=1#市电 2#发电", lines)
+                   IO.File.Delete(temp)
+                   IO.Directory.CreateDirectory(temp)                                   ' a temp file that cannot be opened
+                   Try
+                       previewed = False
+                       window.打印PToolStripMenuItem.PerformClick()
+                       Assert.False(previewed)
+                       Assert.Contains(Info(ParaSet.info_Text.打印发生错误), UI.Texts)
+                   Finally
+                       IO.Directory.Delete(temp)
+                   End Try
                End Sub)
     End Sub
 End Class

@@ -64,6 +64,7 @@ Public Class PictureTests
                        WorkNum = 10
                        HAT560_Main()
                        Assert.False(ComCmd.WritePicture)
+                       Assert.DoesNotContain(Info(ParaSet.info_Text.模块配置写入完成), UI.Texts)
                        Assert.DoesNotContain(Link.Log(), Function(l) l.Contains("picture"))
                    Finally
                        OperatePower = 0
