@@ -567,12 +567,9 @@ Public Class FrmMain
         Dim OpenDig As New OpenFileDialog()
         Dim Model As String = ""
         Dim Fileversion As String = ""
-        Dim i, Num As UInt16
         Dim File_Num As Integer
         Dim StrT As String = ""
-        Dim RowNum As Double = 0
         Dim Config As UInt16 = 0
-        Dim Ecount As UInt16
         OpenDig.Filter = "config.hgm|*.hgm"
         OpenDig.InitialDirectory = IO.Directory.GetCurrentDirectory()
         If OpenDig.ShowDialog(Me) = DialogResult.OK Then
@@ -687,15 +684,11 @@ Public Class FrmMain
     End Function
     Private Sub 另存为ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 另存为ToolStripMenuItem.Click
         Dim SaveDlg As New SaveFileDialog()
-        Dim stt As String
-        Dim Config As Integer = 0
-        Dim Num As Integer = 0
         With SaveDlg
             .FileName = ""
             .Filter = "config.hgm|*.hgm"
             .InitialDirectory = IO.Directory.GetCurrentDirectory()
             If .ShowDialog() = Windows.Forms.DialogResult.OK Then
-                stt = fr.Text
                 ToolStripLabel4.Text = IIf(InitValue(1) = 1, "Config File:", "配置文件：")
                 ToolStripLabel4.Visible = True
                 ToolStripTextBox4.Text = .FileName
