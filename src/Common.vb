@@ -68,7 +68,7 @@ ErrExit:
                     FrmMain.ToolStripProgressBar1.Value = 80
                 End If
             End If
-            If ReadWriteData(ModAddr, 3, HAT560_RConfig_InitAddr, 51) Then
+            If ReadWriteData(ModAddr, 3, HAT560_RConfig_InitAddr, HAT560_Config1.总数) Then
                 If showBar Then
                     If NowWrite Then
                         FrmMain.ToolStripProgressBar1.Value = 20
@@ -77,7 +77,7 @@ ErrExit:
                     End If
                 End If
 
-                Num = 7
+                Num = HAT560_Config2.总数
                 If HAT560Version < 544 Then
                     Num = Num - 4
                 End If
@@ -104,7 +104,7 @@ ErrExit:
                     FrmMain.ToolStripProgressBar1.Value = 20
                 End If
             End If
-            If ReadWriteData(ModAddr, 3, 1000, 12) Then
+            If ReadWriteData(ModAddr, 3, Addr_Timers, Config_Timers.总数) Then
                 If showBar Then
                     If NowWrite Then
                         FrmMain.ToolStripProgressBar1.Value = 15
@@ -116,7 +116,7 @@ ErrExit:
                 Return Ret
             End If
 
-            If ReadWriteData(ModAddr, 3, 1100, 23) Then
+            If ReadWriteData(ModAddr, 3, Addr_System, Config_System.总数) Then
                 If showBar Then
                     If NowWrite Then
                         FrmMain.ToolStripProgressBar1.Value = 20
@@ -128,7 +128,7 @@ ErrExit:
                 Return Ret
             End If
 
-            If ReadWriteData(ModAddr, 3, 1500, 2) Then
+            If ReadWriteData(ModAddr, 3, Addr_Output, Config_Output.总数) Then
                 If showBar Then
                     If NowWrite Then
                         FrmMain.ToolStripProgressBar1.Value = 25
@@ -140,7 +140,7 @@ ErrExit:
                 Return Ret
             End If
 
-            If ReadWriteData(ModAddr, 3, 1600, 4) Then
+            If ReadWriteData(ModAddr, 3, Addr_Module, Config_Module.总数) Then
                 If showBar Then
                     If NowWrite Then
                         FrmMain.ToolStripProgressBar1.Value = 30
@@ -302,21 +302,21 @@ Readit:
                     Calc_CRC(Data(Num))
                     Application.DoEvents()
                 Next
-                ReDim Preserve InData(57)
+                ReDim Preserve InData(HAT560_PY2 - 1)
                 '有些命令的返回功能码有问题，需要进行处理
                 If ComCmd.RConfig Or ComCmd.RModeConfig Or ComCmd.WConfig Then
                     Select Case StartAddr
                         Case HAT560_RConfig_InitAddr
                             srcAddr = 0
                         Case HAT560_RConfig_InitAddr + HAT560_WConfig_Addr2
-                            srcAddr = 51
-                        Case 1000
+                            srcAddr = HAT560_Config1.总数
+                        Case Addr_Timers
                             srcAddr = PY_Timers
-                        Case 1100
+                        Case Addr_System
                             srcAddr = PY_System
-                        Case 1500
+                        Case Addr_Output
                             srcAddr = PY_Output
-                        Case 1600
+                        Case Addr_Module
                             srcAddr = PY_Module
                     End Select
                 Else

@@ -135,11 +135,11 @@ Module Define
     ''' at run time does not move the ones after it.
     ''' </summary>
     Public PY_Timers As UInt16 = 0
-    Public PY_System As UInt16 = PY_Timers + 12
-    Public PY_Input As UInt16 = PY_System + 23
-    Public PY_Output As UInt16 = PY_Input + 0
-    Public PY_Module As UInt16 = PY_Output + 2
-    Public Config_Count As UInt16 = PY_Module + 4
+    Public PY_System As UInt16 = PY_Timers + Config_Timers.总数
+    Public PY_Input As UInt16 = PY_System + Config_System.总数
+    Public PY_Output As UInt16 = PY_Input + Config_Input.总数
+    Public PY_Module As UInt16 = PY_Output + Config_Output.总数
+    Public Config_Count As UInt16 = PY_Module + Config_Module.总数
 
     ''' <summary>
     ''' 8 rows of 132 bytes.

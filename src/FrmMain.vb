@@ -666,7 +666,7 @@ Public Class FrmMain
                 If (InitValue(0) = "HAT560") Then
                     ' HAT560 always writes 58 entries, 0..57, matching the arrays sized in
                     ' ModelInit.
-                    For Num = 0 To 57
+                    For Num = 0 To HAT560_PY2 - 1
                         Print(Ffile, GetName(Num) & "=" & IndataConfig(Num) & vbCrLf)
                     Next
                 Else
@@ -798,20 +798,20 @@ Public Class FrmMain
 
     ''' <summary>
     ''' Sizes the data arrays for the model, then loads defaults into both IndataConfig and
-    ''' ModConfig. HAT560 has 58 config entries (ReDim 57 gives 0..57); HAT520/HAT530 have
+    ''' ModConfig. HAT560 has HAT560_PY2 (58) config entries; HAT520/HAT530 have
     ''' Config_Count. CopyTo throws if InitConfig is longer than these arrays. BitData, ZJDataTime
     ''' and ModInfo are resized only for HAT560.
     ''' </summary>
     Public Sub ModelInit(Optional ByVal First As Integer = -1)
         If (InitValue(0) = "HAT560") Then
-            ReDim IndataConfig(57)
-            ReDim ModConfig(57)
-            ReDim BitData(2)
-            ReDim RealTimeData(19)
-            ReDim JZSJData(14)
-            ReDim GetName(57)
-            ReDim ZJDataTime(19)
-            ReDim ModInfo(5)
+            ReDim IndataConfig(HAT560_PY2 - 1)
+            ReDim ModConfig(HAT560_PY2 - 1)
+            ReDim BitData(HAT560_JianKongBit.总数 - 1)
+            ReDim RealTimeData(HAT560_Jiankong.总数 - 1)
+            ReDim JZSJData(CompanyJZ.总数 - 1)
+            ReDim GetName(HAT560_PY2 - 1)
+            ReDim ZJDataTime(HAT560_Adjust.总数 - 1)
+            ReDim ModInfo(HAT560_Fun11.总数 - 1)
             IndataConfig_Init()
             AlarmName()
             InitConfig.CopyTo(IndataConfig, 0)
@@ -819,8 +819,8 @@ Public Class FrmMain
         Else
             ReDim IndataConfig(Config_Count - 1)
             ReDim ModConfig(Config_Count - 1)
-            ReDim RealTimeData(42)
-            ReDim JZSJData(13)
+            ReDim RealTimeData(Monitor.总数 - 1)
+            ReDim JZSJData(Adjust_XS.总数 - 1)
             ReDim GetName(Config_Count - 1)
             IndataConfig_Init520()
             InitConfig.CopyTo(IndataConfig, 0)

@@ -37,7 +37,7 @@ Module MainF
                 FrmMain.ToolStripProgressBar1.Visible = False
             Case 2
                 '读实时数据
-                If ReadWriteData(ModAddr, &HB, &H0, 6, 0) = False Then
+                If ReadWriteData(ModAddr, &HB, &H0, HAT560_Fun11.总数, 0) = False Then
                     WorkNum = 0
                     MonitorContrName = "XXX"
                 Else
@@ -45,14 +45,14 @@ Module MainF
                     ' code 01. Only a controller that rejects &H0B is then asked for its model in
                     ' register &H23 and taken as HAT520 or HAT530.
                     If Return_FunNum = &H8B01 Then
-                        If ReadWriteData(ModAddr, &H3, &H23, 1, 0) = False Then
+                        If ReadWriteData(ModAddr, &H3, Monitor.控制器型号, 1, 0) = False Then
                             WorkNum = 0
                             MonitorContrName = "XXX"
                             Exit Select
                         Else
-                            If InData(0) = 520 Then
+                            If InData(0) = ContrType.HAT520_Ushort Then
                                 MonitorContrName = "HAT520"
-                            ElseIf InData(0) = 530 Then
+                            ElseIf InData(0) = ContrType.HAT530_Ushort Then
                                 MonitorContrName = "HAT530"
                             Else
                                 MonitorContrName = "XXX"
@@ -66,13 +66,13 @@ Module MainF
                             End If
                         End If
                     Else
-                        ReDim ModInfo(5)
-                        For i = 0 To 5
+                        ReDim ModInfo(HAT560_Fun11.总数 - 1)
+                        For i = 0 To HAT560_Fun11.总数 - 1
                             ModInfo(i) = InData(i)
                         Next
-                        If ModInfo(0) = 1376 Then
+                        If ModInfo(HAT560_Fun11.控制器型号) = ContrType.HAT560_Ushort Then
                             MonitorContrName = "HAT560"
-                            HAT560Version = ModInfo(1)
+                            HAT560Version = ModInfo(HAT560_Fun11.控制器版本号)
                         Else
                             MonitorContrName = "XXX"
                         End If
@@ -103,12 +103,11 @@ Module MainF
                             End If
                         End If
                     Else
-                        If ReadWriteData(ModAddr, &H3, &H0, &H2B, 0) = False Then
+                        If ReadWriteData(ModAddr, &H3, Addr_Monitor, Monitor.总数, 0) = False Then
                             WorkNum = 0
                         Else
-                            ' 43 registers (&H2B) are read, so the array holds indexes 0 to &H2A.
-                            ReDim RealTimeData(&H2A)
-                            For i = 0 To &H2A
+                            ReDim RealTimeData(Monitor.总数 - 1)
+                            For i = 0 To Monitor.总数 - 1
                                 RealTimeData(i) = InData(i)
                             Next
                         End If
@@ -304,10 +303,10 @@ Module MainF
                             End If
                         End If
                     Else
-                        If ReadWriteData(ModAddr, &H3, &H7D0, &HE, 0) = False Then
+                        If ReadWriteData(ModAddr, &H3, Addr_Adjust, Adjust_XS.总数, 0) = False Then
                             WorkNum = 0
                         Else
-                            For i = 0 To &HD
+                            For i = 0 To Adjust_XS.总数 - 1
                                 JZSJData(i) = InData(i)
                             Next
                         End If
@@ -455,16 +454,16 @@ Module MainF
                     End If
                 Else
                     If i < PY_System Then
-                        ConfigAddr = &H3E8 + i
+                        ConfigAddr = Addr_Timers + i
                     End If
                     If i >= PY_System And i < PY_Input Then
-                        ConfigAddr = &H44C + i - PY_System
+                        ConfigAddr = Addr_System + i - PY_System
                     End If
                     If i >= PY_Output And i < PY_Module Then
-                        ConfigAddr = &H5DC + i - PY_Output
+                        ConfigAddr = Addr_Output + i - PY_Output
                     End If
                     If i >= PY_Module And i < Config_Count Then
-                        ConfigAddr = &H640 + i - PY_Module
+                        ConfigAddr = Addr_Module + i - PY_Module
                     End If
                 End If
 
