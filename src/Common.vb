@@ -169,7 +169,7 @@ ErrExit:
 
         Dim debugstr As New List(Of String)
 
-        debugstr.Add(VB.Format(Now, "yyyy-MM-dd HH:mm:ss.fff").ToString & "ReadWriteData功能码")
+        debugstr.Add(VB.Format(Now, "yyyy-MM-dd HH:mm:ss.fff") & "ReadWriteData功能码")
         debugstr.Add(FunNum)
         debugstr.Add("起始地址" & vbTab)
         debugstr.Add(StartAddr)
@@ -253,7 +253,7 @@ ErrExit:
                 Calc_CRC(Data(5))
                 Data(6) = CRCL
                 Data(7) = CRCH
-                debugPrint(String.Concat(VB.Format(Now, "yyyy-MM-dd HH:mm:ss.fff").ToString, "ReadWriteData", IIf(USB_Com, "USB", "COM"), "发送数据", vbTab, ByteArray2HexString(Data)))
+                debugPrint(String.Concat(VB.Format(Now, "yyyy-MM-dd HH:mm:ss.fff"), "ReadWriteData", IIf(USB_Com, "USB", "COM"), "发送数据", vbTab, ByteArray2HexString(Data)))
 
                 If USB_Com Then
                     If USB_HID.WriteReport(Data) Then
@@ -294,7 +294,7 @@ Readit:
                     COM.DiscardInBuffer()
                 End If
 
-                debugPrint(String.Concat(VB.Format(Now, "yyyy-MM-dd HH:mm:ss.fff").ToString, "ReadWriteData收到数据", vbTab, ByteArray2HexString(Data)))
+                debugPrint(String.Concat(VB.Format(Now, "yyyy-MM-dd HH:mm:ss.fff"), "ReadWriteData收到数据", vbTab, ByteArray2HexString(Data)))
 
                 CRCH = &HFF
                 CRCL = &HFF
@@ -388,7 +388,7 @@ ErrExit:
     End Function
 
     Function BitDataN(ByVal D As UInt16, ByVal d1 As UInt16) As Boolean
-        Return IIf(((BitData(D) >> d1) And 1) = 1, True, False)
+        Return ((BitData(D) >> d1) And 1) = 1
     End Function
 
     Function DisTime(ByVal Sec As UInt32, Optional ByVal multiple As Decimal = 1) As String
@@ -478,7 +478,7 @@ ErrExit:
     End Function
 
     Function BitState(ByVal Data As UInt16, ByVal D As UInt16) As Boolean
-        BitState = IIf((((Data >> (D Mod 16)) And 1) = 1), True, False)
+        BitState = ((Data >> (D Mod 16)) And 1) = 1
     End Function
 
 
@@ -828,14 +828,14 @@ ErrExit:
             Try
 
                 If IO.File.Exists(debug_error_file) AndAlso FileLen(debug_error_file) > 1024 * 512 Then
-                    FileCopy(debug_error_file, debug_error_file & Format(Now, "yyyyMMddHHmmss").ToString & ".txt")
+                    FileCopy(debug_error_file, debug_error_file & Format(Now, "yyyyMMddHHmmss") & ".txt")
                     IO.File.Create(debug_error_file).Dispose()
                 End If
                 IO.File.AppendAllText(debug_error_file, msg & vbNewLine)
 
                 If IO.File.Exists(debug_temp_file) Then
                     If FileLen(debug_temp_file) > 1024 * 512 Then
-                        FileCopy(debug_temp_file, debug_temp_file & Format(Now, "yyyyMMddHHmmss").ToString & ".txt")
+                        FileCopy(debug_temp_file, debug_temp_file & Format(Now, "yyyyMMddHHmmss") & ".txt")
                         IO.File.Create(debug_temp_file).Dispose()
                     End If
                     IO.File.AppendAllText(debug_temp_file, msg & vbNewLine)
@@ -849,7 +849,7 @@ ErrExit:
                 Try
                     If IO.File.Exists(debug_temp_file) Then
                         If FileLen(debug_temp_file) > 1024 * 512 Then
-                            FileCopy(debug_temp_file, debug_temp_file & Format(Now, "yyyyMMddHHmmss").ToString & ".txt")
+                            FileCopy(debug_temp_file, debug_temp_file & Format(Now, "yyyyMMddHHmmss") & ".txt")
                             IO.File.Create(debug_temp_file).Dispose()
                         End If
                         IO.File.AppendAllText(debug_temp_file, msg & vbNewLine)

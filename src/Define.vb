@@ -126,7 +126,7 @@ Module Define
     ''' PY1 is the first index of the HAT560 language/function group. PY2 is the HAT560 table
     ''' length, so PY1 + 6 = 57 is the last slot.
     ''' </summary>
-    Public Const HAT560_PY1 As Integer = 51   '51-59
+    Public Const HAT560_PY1 As Integer = 51   '51-57
     Public Const HAT560_PY2 As Integer = 58   
 
     ''' <summary>

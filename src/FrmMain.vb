@@ -728,7 +728,7 @@ Public Class FrmMain
     End Sub
 
     Private Sub 打印PToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 打印PToolStripMenuItem.Click
-        PrintConfig.f()
+        PrintConfig.ShowPreview()
     End Sub
 
     Private Sub 中文ToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 中文ToolStripMenuItem.Click

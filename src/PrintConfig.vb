@@ -4,7 +4,7 @@ Imports System.Drawing
 Imports System.Drawing.Printing
 Module PrintConfig
     ''' <summary>
-    ''' One dialog is shared by every call to f.
+    ''' One dialog is shared by every call to ShowPreview.
     ''' </summary>
     Private PrintPreviewDialog1 As PrintPreviewDialog = New PrintPreviewDialog()
     Private printFont As Font
@@ -15,10 +15,10 @@ Module PrintConfig
     Private streamToPrint As StreamReader
     Private PageNum As Integer
     ''' <summary>
-    ''' Writes the settings of the connected model to the temp file, then shows it in a maximized
+    ''' Writes the settings of the loaded model to the temp file, then shows it in a maximized
     ''' preview. A failure in either step shows one error message and returns.
     ''' </summary>
-    Sub f()
+    Sub ShowPreview()
         Dim file_name As String
         Dim objWriter As StreamWriter
         file_name = Application.StartupPath + "\PrintConfigTemp.hgm"
