@@ -24,7 +24,7 @@ Public Class AdjustPage
             Next
         End If
         Idx.Add(i)
-        Cur.Add(New Label With {.AutoSize = True, .Tag = 0})
+        Cur.Add(New Label With {.AutoSize = True, .Tag = 0, .Text = "0"})
         NewV.Add(New NumericUpDown With {.Maximum = 65535, .Hexadecimal = bcd, .Enabled = Not ro})
         Table.Controls.Add(New Label With {.Text = name, .AutoSize = True})
         Table.Controls.Add(Cur.Last)
@@ -47,7 +47,7 @@ Public Class AdjustPage
     Protected Overridable Sub Tmr_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Tmr.Tick
         Dim d As UInt16() = IIf(Clock, ZJDataTime, JZSJData)
         For k = 0 To Idx.Count - 1
-            If NewV(k).Value = Cur(k).Tag Then NewV(k).Value = d(Idx(k))
+            If NewV(k).Text = Cur(k).Text Then NewV(k).Value = d(Idx(k))
             Cur(k).Tag = d(Idx(k))
             Cur(k).Text = IIf(NewV(k).Hexadecimal, Hex(d(Idx(k))), d(Idx(k)))
         Next

@@ -54,11 +54,15 @@ Public Class AdjustTests
                                Read()
                                Assert.Equal({"21", "9", "30"}, {p.Cur(0).Text, p.Cur(3).Text, p.Cur(8).Text})
                                p.NewV(3).Value = &H10
-                               p.NewV(8).Value = 45
+                               Dim box = p.NewV(8).Controls.OfType(Of TextBox).Single()
+                               box.Text = "4"
+                               UI.Pump(600)        ' the page's timer ticks while the value is half typed
+                               box.Text = "45"
                                p.BtnWrite.PerformClick()
                                Read()
                                Assert.Equal(10, Writes().Length)
                                Assert.DoesNotContain(Writes(), Function(l) l.StartsWith("144 "))
+                               Assert.Contains("143 = 45", Writes())
                                Assert.Equal({"10", "45"}, {p.Cur(3).Text, p.Cur(8).Text})
                            End Sub)
     End Sub
